@@ -212,10 +212,10 @@ retryWriteFiles:
     End Sub
     Private Function IsInsideFolder(ByVal baseDir As String, ByVal targetPath As String) As Boolean
         Try
-            Dim baseFull As String = Path.GetFullPath(baseDir).TrimEnd("\"c, "/"c)
-            Dim targetFull As String = Path.GetFullPath(targetPath).TrimEnd("\"c, "/"c)
+            Dim baseFull As String = Path.GetFullPath(baseDir.Replace("\"c, Path.DirectorySeparatorChar)).TrimEnd("\"c, "/"c)
+            Dim targetFull As String = Path.GetFullPath(targetPath.Replace("\"c, Path.DirectorySeparatorChar)).TrimEnd("\"c, "/"c)
             If String.Equals(baseFull, targetFull, StringComparison.OrdinalIgnoreCase) Then Return True
-            Return targetFull.StartsWith(baseFull & "\", StringComparison.OrdinalIgnoreCase)
+            Return targetFull.StartsWith(baseFull & Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase)
         Catch ex As Exception
             Return False
         End Try

@@ -290,7 +290,7 @@ Module modUpdate
     Friend Sub CreateShortcut(TargetDicrectory As String, TargetFileName As String, shortCutFileName As String)
         Dim DestopPath As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
 
-        Dim Wsh = Activator.CreateInstance(System.Type.GetTypeFromProgID("WScript.Shell"))
+        Dim Wsh = CreateObject("WScript.Shell")
         Dim sll As Object = Wsh.CreateShortcut(DestopPath & "\" & shortCutFileName)
         sll.Description = ""
         sll.Hotkey = ""

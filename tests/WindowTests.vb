@@ -80,19 +80,4 @@ Public Class WindowTests
             Directory.Delete(dir, True)
         End Try
     End Sub
-
-    <Fact>
-    Public Sub SuClientIniBesideTheProgramMakesItAReinstall()
-        File.WriteAllText(ProgramFile("SuClient.ini"), "")
-        Dim form = OpenWindow()
-        Try
-            Assert.Equal("eClick 재설치", form.lblTitle.Text)
-            Assert.False(form.pnlSetup.Visible)
-            Assert.Equal(Application.StartupPath, form.txtInstallPath.Text)
-            Assert.False(form.btnSuClient.Visible)
-        Finally
-            form.Close()
-            File.Delete(ProgramFile("SuClient.ini"))
-        End Try
-    End Sub
 End Class

@@ -1,6 +1,7 @@
 # Sourced by tools/test.sh and tools/start.sh: installs and starts what cspInstall needs on this
 # Debian machine (Mono, MariaDB, Xvfb), loads src/cpm.sql with the user that src/app.config names,
-# and builds the kernel32 ini stand-in (stubs/kernel32), loaded through LD_PRELOAD.
+# builds the kernel32 ini stand-in (stubs/kernel32), loaded through LD_PRELOAD, and records .NET 4.8
+# in Mono's registry.
 ROOT=$(cd "$(dirname "${BASH_SOURCE[0]}")/.." && pwd)
 missing=""
 for pkg in mono-complete mariadb-server xvfb gcc "$@"; do
@@ -20,3 +21,11 @@ mkdir -p "$ROOT/stubs/kernel32/bin"
 gcc -shared -fPIC -O2 -o "$ROOT/stubs/kernel32/bin/libkernel32ini.so" "$ROOT/stubs/kernel32/inifile.c"
 export LD_PRELOAD="$ROOT/stubs/kernel32/bin/libkernel32ini.so${LD_PRELOAD:+:$LD_PRELOAD}"
 export MONO_IOMAP=all
+# Assemblies that the build adds beside cspInstall.exe (e.g. System.Resources.Extensions for its resx)
+# for a copy of the program that holds only the files it downloads.
+export MONO_PATH="$ROOT/src/bin/Debug/net48${MONO_PATH:+:$MONO_PATH}"
+
+# What every machine that runs this .NET 4.8 program holds: the framework's release in the registry.
+reg="/etc/mono/registry/LocalMachine/software/microsoft/net framework setup/ndp/v4/full"
+mkdir -p "$reg"
+echo '<values><value name="Release" type="int">528040</value></values>' > "$reg/values.xml"

@@ -1,5 +1,5 @@
 #!/usr/bin/env bash
 # Builds cspInstall and runs its tests on Mono, against the MariaDB of this machine, under Xvfb.
 set -e
-. "$(dirname "$0")/setup.sh"
+. "$(dirname "$0")/setup.sh" xdotool
 xvfb-run -a dotnet test "$ROOT/tests" "$@"

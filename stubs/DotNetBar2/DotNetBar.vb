@@ -99,7 +99,7 @@ Namespace DevComponents.DotNetBar.Controls
     Public Class ProgressBarX
         Inherits ProgressBar
         Public ReadOnly Property BackgroundStyle As New ElementStyle
-        Public Property Style As eDotNetBarStyle
+        Public Shadows Property Style As eDotNetBarStyle
     End Class
 
     Public Class TextBoxX
