@@ -31,7 +31,7 @@ Module modUpdate
 
 
     Public Sub IxneNex_HTTPDownLoad(httpFilePath As String, DownFilePath As String)
-        Dim FTPPath As String = "http://www.vendor-downloads.example/EMR/InstallProgram/" & httpFilePath
+        Dim FTPPath As String = My.Settings.DOWN_URL & httpFilePath
         My.Computer.Network.DownloadFile(FTPPath, DownFilePath, "", "", True, 100000, True)
     End Sub
     Public ReadOnly Property InstallDirectory As String

@@ -1,5 +1,4 @@
 Imports System.Text
-Imports System.Threading
 Imports cspInstall
 
 Public Class InstallTests
@@ -90,17 +89,6 @@ Public Class InstallTests
         Process.Start("xdotool", "search --sync --name ^cspInstall$ key Return").WaitForExit(60000)
         Assert.True(install.WaitForExit(60000))
         AssertInstalled()
-
-        Dim cspMain As Integer = 0
-        For i = 1 To 100
-            cspMain = (From dir In Directory.GetDirectories("/proc") Where Integer.TryParse(Path.GetFileName(dir), Nothing)
-                       Let cmd = If(File.Exists(dir & "/cmdline"), File.ReadAllText(dir & "/cmdline"), "")
-                       Where cmd.Contains(Bin) AndAlso cmd.Contains("cspMain.exe")
-                       Select CInt(Path.GetFileName(dir))).FirstOrDefault
-            If cspMain <> 0 Then Exit For
-            Thread.Sleep(100)
-        Next
-        Assert.NotEqual(0, cspMain)
-        Process.GetProcessById(cspMain).Kill()
+        KillStarted(Bin, "cspMain.exe")
     End Sub
 End Class

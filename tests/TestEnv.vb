@@ -44,6 +44,22 @@ Friend Module TestEnv
         GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(box, {New KeyEventArgs(Keys.Enter)})
     End Sub
 
+    ' Ends the process that the program started from folder's exe; fails when there is none.
+    Friend Sub KillStarted(folder As String, exe As String)
+        For i = 1 To 100
+            Dim started = (From dir In Directory.GetDirectories("/proc") Where Integer.TryParse(Path.GetFileName(dir), Nothing)
+                           Let cmd = If(File.Exists(dir & "/cmdline"), File.ReadAllText(dir & "/cmdline"), "")
+                           Where cmd.Contains(folder) AndAlso cmd.Contains(exe)
+                           Select CInt(Path.GetFileName(dir))).FirstOrDefault
+            If started <> 0 Then
+                Process.GetProcessById(started).Kill()
+                Return
+            End If
+            Threading.Thread.Sleep(100)
+        Next
+        Assert.Fail($"{exe} was not started from {folder}")
+    End Sub
+
     ' Runs action, answering each message box that it opens; gives their texts.
     Friend Function Answering(action As Action, Optional answer As DialogResult = DialogResult.OK) As List(Of String)
         Dim texts As New List(Of String)

@@ -29,3 +29,5 @@ export MONO_PATH="$ROOT/src/bin/Debug/net48${MONO_PATH:+:$MONO_PATH}"
 reg="/etc/mono/registry/LocalMachine/software/microsoft/net framework setup/ndp/v4/full"
 mkdir -p "$reg"
 echo '<values><value name="Release" type="int">528040</value></values>' > "$reg/values.xml"
+
+. "$ROOT/stubs/download/serve.sh"

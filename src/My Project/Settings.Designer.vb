@@ -44,6 +44,14 @@ Namespace My
                 Return CType(Me("SVR_PWD"), String)
             End Get
         End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),
+         Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1:8642/")>
+        Public ReadOnly Property DOWN_URL() As String
+            Get
+                Return CType(Me("DOWN_URL"), String)
+            End Get
+        End Property
     End Class
 End Namespace
 
