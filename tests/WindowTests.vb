@@ -80,4 +80,18 @@ Public Class WindowTests
             Directory.Delete(dir, True)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub InstallPathsSecondButtonPutsBackTheDefault()
+        Dim form = OpenWindow()
+        Try
+            form.txtYoyangKiho.Text = Code
+            PressEnter(form.txtYoyangKiho)
+            form.txtInstallPath.Text = "/tmp/elsewhere"
+            form.txtInstallPath.Controls.OfType(Of Button).Single(Function(b) b.Text = ChrW(&HF00D)).PerformClick()
+            Assert.Equal("C:\eClick\bin", form.txtInstallPath.Text)
+        Finally
+            form.Close()
+        End Try
+    End Sub
 End Class

@@ -112,8 +112,9 @@ Namespace DevComponents.DotNetBar.Controls
         Public ReadOnly Property ButtonCustom2 As InputButtonSettings
 
         Public Sub New()
-            ButtonCustom2 = New InputButtonSettings(Me, Sub() RaiseEvent ButtonCustom2Click(Me, EventArgs.Empty))
+            ' Docked right in turn: the one added last stands rightmost.
             ButtonCustom = New InputButtonSettings(Me, Sub() RaiseEvent ButtonCustomClick(Me, EventArgs.Empty))
+            ButtonCustom2 = New InputButtonSettings(Me, Sub() RaiseEvent ButtonCustom2Click(Me, EventArgs.Empty))
         End Sub
     End Class
 End Namespace

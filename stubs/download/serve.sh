@@ -10,5 +10,5 @@ done
 for file in talneTro/clientInstall/mysql-connector-net-6.9.11.msi talneTro/clientInstall/MySqlOdbc3.51.12Setup.exe framework/ndp48-web.exe; do
     echo "placeholder" > "$www/$file"
 done
-# A second start finds the port taken and ends at once.
+pkill -f "http.server 8642" || true
 (python3 -m http.server 8642 --bind 127.0.0.1 --directory "$www" >/dev/null 2>&1 &)
