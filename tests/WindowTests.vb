@@ -45,10 +45,14 @@ Public Class WindowTests
             Assert.True(form.pnlBody.Enabled)
             Assert.Equal(My.Computer.Name, form.txtComName.Text)
 
-            form.txtYoyangKiho.Text = "00000000"
-            PressEnter(form.txtYoyangKiho)
-            Assert.Equal("", form.lblHosName.Text)
-            Assert.False(form.pnlBody.Enabled)
+            For Each unknown In {"00000000", ""}
+                form.txtYoyangKiho.Text = Code
+                PressEnter(form.txtYoyangKiho)
+                form.txtYoyangKiho.Text = unknown
+                PressEnter(form.txtYoyangKiho)
+                Assert.Equal("", form.lblHosName.Text)
+                Assert.False(form.pnlBody.Enabled)
+            Next
         Finally
             form.Close()
         End Try
