@@ -4,7 +4,7 @@
 # in Mono's registry.
 ROOT=$(cd "$(dirname "${BASH_SOURCE[0]}")/.." && pwd)
 missing=""
-for pkg in mono-complete mariadb-server xvfb gcc "$@"; do
+for pkg in mono-complete mariadb-server xvfb xauth gcc "$@"; do
     dpkg -s "$pkg" >/dev/null 2>&1 || missing="$missing $pkg"
 done
 if [ -n "$missing" ]; then
