@@ -42,8 +42,7 @@ Public Class InstallTests
         Dim shortcut = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Desktop), "eClick.lnk")
         File.Delete(shortcut)
         Dim form = OpenWindow()
-        form.txtYoyangKiho.Text = Code
-        PressEnter(form.txtYoyangKiho)
+        EnterCode(form, Code)
         form.txtInstallPath.Text = Bin
 
         Assert.Equal({"설치가 완료되었습니다."}, Answering(Sub() form.btnInstall.PerformClick()))

@@ -40,15 +40,17 @@ Friend Module TestEnv
         Return form
     End Function
 
-    Friend Sub PressEnter(box As Control)
-        GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(box, {New KeyEventArgs(Keys.Enter)})
+    ' Types the hospital code and presses Enter in its box.
+    Friend Sub EnterCode(form As frmMainUpdate, code As String)
+        form.txtYoyangKiho.Text = code
+        GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form.txtYoyangKiho, {New KeyEventArgs(Keys.Enter)})
     End Sub
 
     ' Ends the process that the program started from folder's exe; fails when there is none.
     Friend Sub KillStarted(folder As String, exe As String)
         For i = 1 To 100
             Dim started = (From dir In Directory.GetDirectories("/proc") Where Integer.TryParse(Path.GetFileName(dir), Nothing)
-                           Let cmd = If(File.Exists(dir & "/cmdline"), File.ReadAllText(dir & "/cmdline"), "")
+                           Let cmd = CommandLine(dir)
                            Where cmd.Contains(folder) AndAlso cmd.Contains(exe)
                            Select CInt(Path.GetFileName(dir))).FirstOrDefault
             If started <> 0 Then
@@ -59,6 +61,14 @@ Friend Module TestEnv
         Next
         Assert.Fail($"{exe} was not started from {folder}")
     End Sub
+
+    Private Function CommandLine(processDir As String) As String
+        Try
+            Return File.ReadAllText(processDir & "/cmdline")
+        Catch ex As IOException ' the process has ended meanwhile
+            Return ""
+        End Try
+    End Function
 
     ' Runs action, answering each message box that it opens; gives their texts.
     Friend Function Answering(action As Action, Optional answer As DialogResult = DialogResult.OK) As List(Of String)

@@ -39,17 +39,14 @@ Public Class WindowTests
     Public Sub HospitalCodeOpensThePanelOnlyWhenFound()
         Dim form = OpenWindow()
         Try
-            form.txtYoyangKiho.Text = Code
-            PressEnter(form.txtYoyangKiho)
+            EnterCode(form, Code)
             Assert.Equal("테스트의원", form.lblHosName.Text)
             Assert.True(form.pnlBody.Enabled)
             Assert.Equal(My.Computer.Name, form.txtComName.Text)
 
             For Each unknown In {"00000000", ""}
-                form.txtYoyangKiho.Text = Code
-                PressEnter(form.txtYoyangKiho)
-                form.txtYoyangKiho.Text = unknown
-                PressEnter(form.txtYoyangKiho)
+                EnterCode(form, Code)
+                EnterCode(form, unknown)
                 Assert.Equal("", form.lblHosName.Text)
                 Assert.False(form.pnlBody.Enabled)
             Next
@@ -67,8 +64,7 @@ Public Class WindowTests
         File.WriteAllText(ini, "[old]" & vbLf & "stale=1" & vbLf)
         Dim form = OpenWindow()
         Try
-            form.txtYoyangKiho.Text = Code
-            PressEnter(form.txtYoyangKiho)
+            EnterCode(form, Code)
             form.txtComName.Text = "PC-1"
             form.txtInstallPath.Text = dir
             form.btnSuClient.PerformClick()
@@ -89,8 +85,7 @@ Public Class WindowTests
     Public Sub InstallPathsSecondButtonPutsBackTheDefault()
         Dim form = OpenWindow()
         Try
-            form.txtYoyangKiho.Text = Code
-            PressEnter(form.txtYoyangKiho)
+            EnterCode(form, Code)
             form.txtInstallPath.Text = "/tmp/elsewhere"
             form.txtInstallPath.Controls.OfType(Of Button).Single(Function(b) b.Text = ChrW(&HF00D)).PerformClick()
             Assert.Equal("C:\eClick\bin", form.txtInstallPath.Text)
