@@ -115,7 +115,7 @@ Public Class frmMainUpdate
         End If
         DT.Dispose()
 
-        If _files.Count = 0 Then Exit Sub
+        If _files.Count = 0 Then ControlsEnabled(True) : Exit Sub
 
         Dim totalCnt = _files.Count
         Dim n = 0
@@ -158,6 +158,9 @@ retryWriteFiles:
                             alreadyTried = True
                             GoTo retryWriteFiles
                         End If
+                        MsgBox($"설치에 실패하였습니다.{vbCrLf}{filePath}{vbCrLf}{ex.Message}")
+                        ControlsEnabled(True)
+                        Exit Sub
                     End Try
                 End With
             End If

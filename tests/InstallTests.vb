@@ -53,6 +53,22 @@ Public Class InstallTests
     End Sub
 
     <Fact>
+    Public Sub InstallStopsAndSaysSoWhenAFileCannotBeWritten()
+        Directory.CreateDirectory(Path.Combine(Bin, "sub", "b.txt"))
+        Dim form = OpenWindow()
+        Try
+            EnterCode(form, Code)
+            form.txtInstallPath.Text = Bin
+            Dim text = Assert.Single(Answering(Sub() form.btnInstall.PerformClick()))
+            Assert.StartsWith("설치에 실패하였습니다.", text)
+            Assert.Contains($"{Bin}\sub\b.txt", text)
+            Assert.True(form.btnInstall.Enabled)
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ReinstallFixesThePathAsksForShortcutsAndStampsTheVersion()
         File.WriteAllText(ProgramFile("SuClient.ini"), "")
         Try
