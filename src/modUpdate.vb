@@ -161,7 +161,7 @@ Module modUpdate
     End Sub
 
 
-    Friend Function FindWindowClose(Optional ByVal lpClassName As String = "", Optional ByVal lpWindowName As String = "") As Boolean
+    Friend Function FindWindowClose(Optional ByVal lpClassName As String = Nothing, Optional ByVal lpWindowName As String = Nothing) As Boolean
         Dim swFndWnd As Stopwatch = New Stopwatch
         Dim FndWnd As IntPtr
         Dim FndCls As Boolean = True
@@ -264,7 +264,7 @@ Module modUpdate
 
     End Function
 
-    Public Function commandExecute(FileName As String, Optional Arguments As String = "", Optional CreateNoWindow As Boolean = False, Optional UseShellExecute As Boolean = False) As Boolean
+    Public Function commandExecute(FileName As String, Optional Arguments As String = "", Optional CreateNoWindow As Boolean = False, Optional UseShellExecute As Boolean = True) As Boolean
         Dim FndProcsInfo As New System.Diagnostics.ProcessStartInfo
         Dim FndProc As New Process
         If Trim(FileName) = "" Then Return False
@@ -320,12 +320,15 @@ Module modUpdate
 
                         If UCase(DisplayName) = UCase(tmp) AndAlso DisplayVersion = tmp1 Then
                             Rtn = True
+                            rk_sub.Close()
                             Exit For
                         End If
 
                     End If
                 End If
+                rk_sub.Close()
             Next
+            rk.Close()
         Else
             Return True
 
