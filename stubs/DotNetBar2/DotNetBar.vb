@@ -62,7 +62,7 @@ Namespace DevComponents.DotNetBar
             End Get
             Set(value As String)
                 _symbol = value
-                Btn.Text = If(_text = "", value, _text)
+                Btn.Text = If(_text = "", _symbol, _text)
             End Set
         End Property
 
@@ -72,7 +72,7 @@ Namespace DevComponents.DotNetBar
             End Get
             Set(value As String)
                 _text = value
-                Btn.Text = If(value = "", _symbol, value)
+                Btn.Text = If(_text = "", _symbol, _text)
             End Set
         End Property
 
