@@ -2,12 +2,15 @@
 # Starts cspInstall on Mono with its stand-ins, on the user's display (Xvfb where there is none).
 #   bash tools/start.sh [FOLDER] [ARGUMENT]
 # runs the build's cspInstall.exe, or FOLDER/cspInstall.exe when a folder is given (e.g. `autoinstall`).
-# Xvfb runs with -noreset, as in tools/test.sh.
 set -e
 . "$(dirname "$0")/setup.sh" fonts-nanum
 dotnet build "$ROOT/src" -nologo -v q
 dir="$ROOT/src/bin/Debug/net48"
 if [ -d "${1:-}" ]; then dir=$(cd "$1" && pwd); shift; fi
 cd "$dir"
-if [ -z "${DISPLAY:-}" ]; then exec xvfb-run -a -s "-screen 0 1280x1024x24 -noreset" mono cspInstall.exe "$@"; fi
+if [ -z "${DISPLAY:-}" ]; then
+    # An Xvfb that outlives this run, as the bootstrap starts its copy and ends; -noreset as in tools/test.sh.
+    read -r n < <(Xvfb -displayfd 1 -screen 0 1280x1024x24 -noreset 2>/dev/null &)
+    export DISPLAY=":$n"
+fi
 exec mono cspInstall.exe "$@"
