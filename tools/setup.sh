@@ -30,4 +30,8 @@ reg="/etc/mono/registry/LocalMachine/software/microsoft/net framework setup/ndp/
 mkdir -p "$reg"
 echo '<values><value name="Release" type="int">528040</value></values>' > "$reg/values.xml"
 
+# Xvfb resets when its last client leaves, and Mono's Windows Forms closes one connection before it
+# opens the next, so a program started alone (the bootstrap's copy) could find no display: -noreset.
+XVFB_ARGS="-screen 0 1280x1024x24 -noreset"
+
 . "$ROOT/stubs/download/serve.sh"

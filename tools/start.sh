@@ -9,8 +9,8 @@ dir="$ROOT/src/bin/Debug/net48"
 if [ -d "${1:-}" ]; then dir=$(cd "$1" && pwd); shift; fi
 cd "$dir"
 if [ -z "${DISPLAY:-}" ]; then
-    # An Xvfb that outlives this run, as the bootstrap starts its copy and ends; -noreset as in tools/test.sh.
-    read -r n < <(Xvfb -displayfd 1 -screen 0 1280x1024x24 -noreset 2>/dev/null &)
+    # An Xvfb that outlives this run, as the bootstrap starts its copy and ends.
+    read -r n < <(Xvfb -displayfd 1 $XVFB_ARGS 2>/dev/null &)
     export DISPLAY=":$n"
 fi
 exec mono cspInstall.exe "$@"
