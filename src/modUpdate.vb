@@ -31,8 +31,8 @@ Module modUpdate
 
 
     Public Sub IxneNex_HTTPDownLoad(httpFilePath As String, DownFilePath As String)
-        Dim FTPPath As String = My.Settings.DOWN_URL & httpFilePath
-        My.Computer.Network.DownloadFile(FTPPath, DownFilePath, "", "", True, 100000, True)
+        Dim DownloadURL As String = My.Settings.DOWN_URL & httpFilePath
+        My.Computer.Network.DownloadFile(DownloadURL, DownFilePath, "", "", True, 100000, True)
     End Sub
     Public ReadOnly Property InstallDirectory As String
         Get
