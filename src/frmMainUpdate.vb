@@ -342,11 +342,6 @@ retryWriteFiles:
             Return txtYoyangKiho.Text?.Trim
         End Get
     End Property
-    Private ReadOnly Property YoyangKiho As String
-        Get
-            Return txtYoyangKiho.Text?.Trim
-        End Get
-    End Property
     Private Sub LoadYoyangKiho()
         Vm.LoadYoyangKihoFromInstall(GetYoyangKiho)
     End Sub
