@@ -306,19 +306,19 @@ Module modUpdate
         Dim rk As Microsoft.Win32.RegistryKey
         Dim rk_sub As Microsoft.Win32.RegistryKey
         Dim rk_subkey As String
-        Dim SubKeys As String
+        Dim SubKeyName As String
         rk_subkey = "SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall"
 
         rk = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(rk_subkey)
         If Not rk Is Nothing Then
-            For Each SubKeys In rk.GetSubKeyNames
-                rk_sub = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(rk_subkey & "\" & SubKeys)
-                Dim tmp As Object = rk_sub.GetValue("DisplayName", "")
-                If Not tmp Is Nothing Then
-                    Dim tmp1 As Object = rk_sub.GetValue("DisplayVersion", "")
-                    If Not tmp1 Is Nothing Then
+            For Each SubKeyName In rk.GetSubKeyNames
+                rk_sub = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(rk_subkey & "\" & SubKeyName)
+                Dim AppName As Object = rk_sub.GetValue("DisplayName", "")
+                If Not AppName Is Nothing Then
+                    Dim AppVersion As Object = rk_sub.GetValue("DisplayVersion", "")
+                    If Not AppVersion Is Nothing Then
 
-                        If UCase(DisplayName) = UCase(tmp) AndAlso DisplayVersion = tmp1 Then
+                        If UCase(DisplayName) = UCase(AppName) AndAlso DisplayVersion = AppVersion Then
                             Rtn = True
                             rk_sub.Close()
                             Exit For
