@@ -143,7 +143,6 @@ Module modUpdate
                                 ByVal Buffer() As Byte,
                                 Optional ByVal DBName As String = "cpm")
         Dim Cmd As New MySqlCommand()
-        Dim param As New MySqlParameter()
         Cmd.Parameters.Add("?", MySqlDbType.Binary).Value = Buffer
         If Not tCon.Database = DBName Then
             tCon.ChangeDatabase(DBName)
@@ -223,18 +222,17 @@ Module modUpdate
 
     ''bytes압축버전
     Public Function CompressByte(Buf() As Byte) As Byte()
-        Dim OriginalBytes() As Byte = Buf
         Dim CompressedBytes() As Byte
         Try
             Using compressedStream As MemoryStream = New MemoryStream()
                 Using zipStream As System.IO.Compression.GZipStream = New System.IO.Compression.GZipStream(compressedStream, System.IO.Compression.CompressionMode.Compress, True)
-                    zipStream.Write(OriginalBytes, 0, OriginalBytes.Length)
+                    zipStream.Write(Buf, 0, Buf.Length)
                 End Using
                 CompressedBytes = compressedStream.ToArray()
             End Using
         Catch exception As ApplicationException
             MessageBox.Show(exception.Message, "An Error occured during compression", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            Return OriginalBytes
+            Return Buf
         End Try
         Return CompressedBytes
 
